@@ -208,7 +208,7 @@ befut:
                     End Try
                 End If
 
-                If szamlaitem.ToUpper.Contains("OUT:") Then
+                If szamlaitem.ToUpper.StartsWith("OUT:") Then
                     Try
                         funkci &= ";" & szamlaitem
                     Catch ex As Exception
@@ -1017,8 +1017,8 @@ kovetkezo:
 
                     Try
                         Dim ret As String = ""
-                        If Not check Then
-                            funkci &= "CHECK:false"
+                        If Not check And Not funkci.Contains(";CHECK:false") Then
+                            funkci &= ";CHECK:false"
                         End If
                         If Not json = "" Then
                             ret = xmlservicecall(zipcontent, funkci & ";enc:" & json, args(3), adminemail, args(4))
@@ -1054,6 +1054,7 @@ kimegy:
             If Not FileIO.FileSystem.DirectoryExists(logpath) Then
                 FileIO.FileSystem.CreateDirectory(logpath)
             End If
+            FileIO.FileSystem.CreateDirectory(System.AppDomain.CurrentDomain.BaseDirectory & "SZAMLATEMP")
             Dim filename As String = logpath & "\" & Now.ToString("HHmmss-FF") & ".txt"
             Dim hibaneve As String = System.AppDomain.CurrentDomain.BaseDirectory & "SZAMLATEMP\hiba.txt"
             Dim sw As StreamWriter = New StreamWriter(filename, False, System.Text.Encoding.Default)
