@@ -511,7 +511,7 @@ Public Class CFixTXT
 
             attr_prop = New String() {"CSOP", "FORMULAS"}
             For Each prop As String In attr_prop
-                If Not elem.Attributes.Item(prop) Is Nothing Then
+                If Not elem.Attributes(prop) Is Nothing Then
                     elem.Attributes.Remove(elem.Attributes(prop))
                 End If
             Next

@@ -350,11 +350,11 @@ befut:
                         Try
                             ReDim xmlel.FileList(filelista.GetUpperBound(0), 2)
                             For honnan As Integer = 0 To filelista.GetUpperBound(0)
-                                xmlel.FileList(honnan, 1) = filelista(honnan, 0)
+                                xmlel.FileList(honnan, 1) = filelista(honnan, 1)
                             Next
                             If f <> "OK" Then Throw New Exception(f)
 
-                            f = myFtp.connect("ftp.customer.example", "ftpuser", "FTP_PASSWORD", False)
+                            f = myFtp.connect(My.Settings.ftphost, "ftpuser", "FTP_PASSWORD", False)
                             If f <> "OK" Then Throw New Exception(f)
 
                             f = myFtp.changedir(mentes, True)
@@ -627,7 +627,7 @@ kihagy:
                             If Not xmlel.descdoit(funkci) Then hiba.AddRange(xmlel.hibalist) : GoTo kovetkezo
                         End If
                         If desc = "M" Then
-                            'nincs returnolás
+                            xmlel.CommXML.Load(file)
                         End If
                         If Not xmlel.descszamlaparser() Then hiba.AddRange(xmlel.hibalist) : GoTo kovetkezo
                         If System.IO.File.Exists(tempdir & "\outxml.zip") Then System.IO.File.Delete(tempdir & "\outxml.zip")
@@ -778,12 +778,10 @@ kovetkezo:
 
                     Dim rootElement As XmlElement = outdoc.DocumentElement
                     outdoc.InsertBefore(decl, rootElement)
-                    If konyvtar Then
-
-
-                        If Directory.GetFiles(file, "*." & fileext).Count > 0 Then
+                        Dim fixfileok() As String = If(konyvtar, Directory.GetFiles(file, "*." & fileext), {file})
+                        If fixfileok.Count > 0 Then
                             Dim x As Integer = 1
-                            For Each cik As String In Directory.GetFiles(file, "*." & fileext)
+                            For Each cik As String In fixfileok
                                 Dim hk As String = ""
                                 log.Add(Now.ToString("HH:mm:ss") & " - " & cik & "feldolgozása folyamatban")
                                 json = ""
@@ -842,32 +840,6 @@ kovetkezo:
                             hiba.Add(file & " könyvtárban egyetlen ." & fileext & " állomány sem található")
                             GoTo kimegy
                         End If
-                    Else
-                        Dim hk As String = ""
-
-                        log.Add(Now.ToString("HH:mm:ss") & " - " & file & " feldolgozása kezdődött")
-                        plussz = New CFixTXT(file, hk, json)
-                        If Not hk = "" Then
-                            hiba.Add(hk)
-                            GoTo kimegy
-                        End If
-
-                        hk = plussz.feldolgoz(Nothing, 0, 0, 1, Nothing)
-                        If Not hk = "OK" Then hiba.Add(hk) : GoTo kimegy
-                        hk = plussz.attr_rendez(Nothing, 0)
-                        If Not hk = "OK" Then hiba.Add(hk) : GoTo kimegy
-                        If Not plussz.XMLOUT.SelectSingleNode("szamla") Is Nothing Then
-                            Dim xmlatrib As XmlAttribute = plussz.XMLOUT.CreateAttribute("ID")
-                            xmlatrib.Value = "1"
-                            plussz.XMLOUT.SelectSingleNode("szamla").Attributes.Append(xmlatrib)
-                        Else
-                            hiba.Add("Hiányzó <szamla> mező az XML-ben. 1. számlánál")
-                            GoTo kimegy
-                        End If
-
-                        outdoc.SelectSingleNode("szamlak").AppendChild(plussz.XMLOUT.DocumentElement)
-                        log.Add(Now.ToString("HH:mm:ss") & " - " & file & " feldolgozása kész")
-                    End If
                 Catch ex As Exception
                     hiba.Add("Hiba a feldolgozás során: " & file & ", " & ex.Message)
                     GoTo kimegy

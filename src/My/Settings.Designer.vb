@@ -73,6 +73,15 @@ Namespace My
                 Return CType(Me("xmlPost_webmakexml_a00_WebMakeXML"),String)
             End Get
         End Property
+        
+        <Global.System.Configuration.ApplicationScopedSettingAttribute(),  _
+         Global.System.Diagnostics.DebuggerNonUserCodeAttribute(),  _
+         Global.System.Configuration.DefaultSettingValueAttribute("ftp.customer.example")>  _
+        Public ReadOnly Property ftphost() As String
+            Get
+                Return CType(Me("ftphost"),String)
+            End Get
+        End Property
     End Class
 End Namespace
 

@@ -88,7 +88,7 @@ Module XmlServiceStub
         Directory.CreateDirectory(mappa)
         Dim naplo As New StringBuilder
         For Each szamla As XmlNode In csomag.SelectNodes("package/szamlak/szamla")
-            Dim fname As String = szamla("fname").InnerText, ok As String = ""
+            Dim fname As String = Path.GetFileName(szamla("fname").InnerText), ok As String = ""
             Try
                 Dim bajtok As Byte() = Convert.FromBase64String(szamla("data").InnerText)
                 Select Case ftype
@@ -104,7 +104,7 @@ Module XmlServiceStub
             If ok <> "" Then naplo.Append("<servicelog><fname>" & System.Security.SecurityElement.Escape(fname) & "</fname><event EventName=""SERVICE"" Error=""True"">" & System.Security.SecurityElement.Escape(ok) & "</event></servicelog>")
         Next
         For Each csatolt As XmlNode In csomag.SelectNodes("package/szamlak/csatoltfileok/file")
-            File.WriteAllBytes(Path.Combine(mappa, csatolt("filename").InnerText), Convert.FromBase64String(csatolt("data").InnerText))
+            File.WriteAllBytes(Path.Combine(mappa, Path.GetFileName(csatolt("filename").InnerText)), Convert.FromBase64String(csatolt("data").InnerText))
         Next
         Return naplo.ToString
     End Function
