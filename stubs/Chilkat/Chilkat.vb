@@ -12,7 +12,14 @@ Friend Module Trial
         Try
             If Not File.Exists(TrialFile) Then
                 Directory.CreateDirectory(Path.GetDirectoryName(TrialFile))
-                File.WriteAllText(TrialFile, DateTime.UtcNow.ToString("o"))
+                ' Written aside and renamed, so a program starting at the same moment never reads half a date.
+                Dim uj As String = TrialFile & "." & Guid.NewGuid().ToString("N")
+                File.WriteAllText(uj, DateTime.UtcNow.ToString("o"))
+                Try
+                    File.Move(uj, TrialFile)
+                Catch ex As IOException
+                    File.Delete(uj)
+                End Try
             End If
             Dim kezdet As DateTime = DateTime.Parse(File.ReadAllText(TrialFile), Nothing, Globalization.DateTimeStyles.RoundtripKind)
             Dim eltelt As Double = (DateTime.UtcNow - kezdet).TotalDays
