@@ -2,6 +2,9 @@
 ' MONO_IOMAP=all and the display the test command gives (xvfb-run), against stand-ins started here.
 Imports System.Diagnostics
 
+' One program at a time on the display: parallel runs under Xvfb were seen to miss it.
+<Assembly: CollectionBehavior(DisableTestParallelization:=True)>
+
 Friend Module Futtato
 
     ' The test's own output path with tests/xmlPost.Tests swapped for src is xmlPost's output folder.
@@ -16,15 +19,17 @@ Friend Module Futtato
 
     ' Starts a program and gives it back running; its standard output is read by the caller.
     Function Indit(exe As String, args As String, Optional dir As String = Nothing) As Process
-        Dim psi As New ProcessStartInfo(exe, args) With {.UseShellExecute = False, .RedirectStandardOutput = True, .WorkingDirectory = If(dir, AppDomain.CurrentDomain.BaseDirectory)}
+        Dim psi As New ProcessStartInfo(exe, args) With {.UseShellExecute = False, .RedirectStandardOutput = True, .RedirectStandardError = True, .WorkingDirectory = If(dir, AppDomain.CurrentDomain.BaseDirectory)}
         psi.EnvironmentVariables("MONO_IOMAP") = "all"
         Return Process.Start(psi)
     End Function
 
     Function Futtat(exe As String, args As String, dir As String) As String
         Using p As Process = Indit(exe, args, dir)
+            Dim hiba As Threading.Tasks.Task(Of String) = p.StandardError.ReadToEndAsync()
             Dim ki As String = p.StandardOutput.ReadToEnd()
             Assert.True(p.WaitForExit(120000), exe & " " & args & " did not end")
+            Assert.True(p.ExitCode = 0, exe & " " & args & " ended with " & p.ExitCode & ": " & hiba.Result)
             Return ki
         End Using
     End Function
