@@ -26,11 +26,11 @@ Friend Module Futtato
 
     Function Futtat(exe As String, args As String, dir As String) As String
         Using p As Process = Indit(exe, args, dir)
+            Dim ki As Threading.Tasks.Task(Of String) = p.StandardOutput.ReadToEndAsync()
             Dim hiba As Threading.Tasks.Task(Of String) = p.StandardError.ReadToEndAsync()
-            Dim ki As String = p.StandardOutput.ReadToEnd()
-            Assert.True(p.WaitForExit(120000), exe & " " & args & " did not end")
+            If Not p.WaitForExit(120000) Then p.Kill() : Assert.True(False, exe & " " & args & " did not end (a dialog?)")
             Assert.True(p.ExitCode = 0, exe & " " & args & " ended with " & p.ExitCode & ": " & hiba.Result)
-            Return ki
+            Return ki.Result
         End Using
     End Function
 

@@ -121,6 +121,7 @@ Public Class SzamlaPostTests
                 Do Until File.Exists(naplofajl) AndAlso File.ReadAllText(naplofajl).Contains("Initializing") OrElse Now - t > TimeSpan.FromSeconds(10)
                     Threading.Thread.Sleep(100)
                 Loop
+                ' The service by this machine's name: a loopback address never goes through a proxy.
                 Dim url As String = "http://" & Net.Dns.GetHostName() & ":" & svc.Port & "/"
                 XmlPost(dir, ZipFajl(dir, "csomag.zip", Ketszamla) & ";PROXY:127.0.0.1:" & port & ":tartomany", url, Adoszam, "AZ1")
                 Assert.Contains("OK|SZAMLA-POST;ZIP||2 szamla", Naplo(dir))
