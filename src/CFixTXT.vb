@@ -484,7 +484,7 @@ Public Class CFixTXT
                         _szamlatxt(i - 1).Add(feltolsor)
                     Loop Until (lapsor = _pageline) Or asor Is Nothing
                     i = i + 1
-                Loop Until asor Is Nothing
+                Loop Until asor Is Nothing Or sr.Peek() = -1
             End Using
         Catch ex As Exception
             hiba = "Hiba a TXT-t feldolgozó objektum létrehozásakor: " & ex.Message

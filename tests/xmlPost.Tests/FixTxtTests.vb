@@ -3,12 +3,16 @@ Public Class FixTxtTests
 
     Const Adoszam As String = "12345678"
 
-    ' A printout in the built-in layout (see the README): header rows 2-4, items from row 7.
-    Private Shared Function Nyomtatvany(dir As String, n As Integer) As String
-        Dim sorok As New List(Of String) From {"FEJLEC", "SZ-2026-" & n, "2026-12-01", "Vevo Kft " & n, "", "Megnevezes"}
-        sorok.Add("Alma".PadRight(40) & "3".PadLeft(10) & "300".PadLeft(15))
-        sorok.Add("Korte".PadRight(40) & "2".PadLeft(10) & "250".PadLeft(15))
-        sorok.AddRange(Enumerable.Repeat("", 24))
+    ' A printout in the built-in layout (see the README): header rows 2-4, items from row 7. With
+    ' oldalak it is that many whole pages of 60 lines, each with its items from row 7.
+    Private Shared Function Nyomtatvany(dir As String, n As Integer, Optional oldalak As Integer = 0) As String
+        Dim sorok As New List(Of String) From {"FEJLEC"}
+        For oldal = 1 To Math.Max(oldalak, 1)
+            sorok.AddRange({"SZ-2026-" & n, "2026-12-01", "Vevo Kft " & n, "", "Megnevezes"})
+            sorok.Add("Alma".PadRight(40) & "3".PadLeft(10) & "300".PadLeft(15))
+            sorok.Add("Korte".PadRight(40) & CStr(oldal + 1).PadLeft(10) & "250".PadLeft(15))
+            sorok.AddRange(Enumerable.Repeat("", If(oldalak = 0, 24, 53)))
+        Next
         Return Fajl(dir, "p" & n & ".TXT", String.Join(vbCrLf, sorok) & vbCrLf)
     End Function
 
@@ -26,6 +30,20 @@ Public Class FixTxtTests
             Assert.Equal("2026-12-01", elso("kelt").InnerText)
             Assert.Equal({"Alma|3|300", "Korte|2|250"}, elso.SelectNodes("tetelek/tetel").Cast(Of XmlNode).Select(Function(t) t("megnevezes").InnerText & "|" & t("mennyiseg").InnerText & "|" & t("ertek").InnerText))
             Assert.Contains("OK|SZAMLA-POST;ZIP|enc:utf-8|1 szamla", Naplo(dir))
+        End Using
+    End Sub
+
+    <Fact>
+    Sub TeljesOldalakraVegzodoNyomtatvanyok()
+        Using svc As New Szolgaltatas
+            Dim dir As String = Telepit(), be As String = UjMappa()
+            Nyomtatvany(be, 6, 1)
+            Nyomtatvany(be, 7, 2)
+            XmlPost(dir, be & ";MODE:TXT;DESC:F", svc.Url, Adoszam, "AZ1")
+            Assert.Equal("", Hibatxt(dir))
+            Dim tetelek As String() = svc.Kapott(Adoszam, "SZAMLA-POST").Select(AddressOf Xml).OrderBy(Function(x) x.SelectSingleNode("szamlak/szamla/szamlaszam").InnerText).
+                Select(Function(x) String.Join(",", x.SelectNodes("szamlak/szamla/tetelek/tetel/mennyiseg").Cast(Of XmlNode).Select(Function(t) t.InnerText))).ToArray()
+            Assert.Equal({"3,2", "3,2,3,3"}, tetelek)
         End Using
     End Sub
 
