@@ -31,8 +31,7 @@ Public Class FtpTests
     End Function
 
     Private Shared Function Feltoltott(gyoker As String) As String()
-        Dim d As String = Path.Combine(gyoker, "XMLPOSTUP", Adoszam, Now.ToString("yy-MM-dd"))
-        Return If(Directory.Exists(d), Directory.GetFiles(d).Select(AddressOf Path.GetFileName).OrderBy(Function(f) f).ToArray(), {})
+        Return Nevek(Path.Combine(gyoker, "XMLPOSTUP", Adoszam, Now.ToString("yy-MM-dd")))
     End Function
 
     <Fact>

@@ -55,9 +55,13 @@ Friend Module Futtato
         Return If(File.Exists(f), File.ReadAllText(f), "")
     End Function
 
-    Function Mappa(dir As String, alt As String) As String()
-        Dim d As String = Path.Combine(dir, "XMLPOSTLOG", Ma, alt)
+    ' The sorted names of a folder's files; none when the folder does not exist.
+    Function Nevek(d As String) As String()
         Return If(Directory.Exists(d), Directory.GetFiles(d).Select(AddressOf Path.GetFileName).OrderBy(Function(f) f).ToArray(), {})
+    End Function
+
+    Function Mappa(dir As String, alt As String) As String()
+        Return Nevek(Path.Combine(dir, "XMLPOSTLOG", Ma, alt))
     End Function
 
     Function Xml(f As String) As XmlDocument
