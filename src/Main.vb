@@ -77,7 +77,7 @@ befut:
         log.Add(Now.ToString("HH:mm:ss") & " - hívás:" & par)
 
 
-        If args.Count <= 5 And args.Count >= 4 Then
+        If args.Count = 5 Then
             Dim funkci As String = "SZAMLA-POST;ZIP"
 
             If Split(XMLServUrl, ";").Last.ToUpper = "SZAMLA-REP" Then
@@ -142,7 +142,7 @@ befut:
                 End If
 
                 If szamlaitem.ToUpper.Contains("URL:") Then
-                    url = Split(szamlaitem, ":", 2).Last.ToUpper
+                    url = Split(szamlaitem, ":", 2).Last
                 End If
 
                 If szamlaitem.ToUpper.Contains("EXT:") Then
@@ -576,7 +576,7 @@ kihagy2:
                                                     End If
 
                                                     If szamla.Item(v).ParentNode.FirstChild.NodeType = XmlNodeType.XmlDeclaration Then szamla.Item(v).ParentNode.RemoveChild(szamla.Item(v).ParentNode.FirstChild)
-                                                    xmlsz.InnerXml &= szamla.Item(v).ParentNode.InnerXml
+                                                    If v = szamla.Count - 1 OrElse szamla.Item(v + 1).ParentNode IsNot szamla.Item(v).ParentNode Then xmlsz.InnerXml &= szamla.Item(v).ParentNode.InnerXml
                                                 Else
                                                     xmlsz.AppendChild(szamlak(v))
                                                 End If
@@ -896,10 +896,10 @@ kovetkezo:
                                 Throw New Exception("Az XML-ben hibásan, vagy nincsenek megjelölve csatolandó állományok!")
                             End If
                             Dim xmlfilename As String = Path.GetFileName(Path.GetFileNameWithoutExtension(file))
-                            output = BeZip(xmlcontent.OuterXml, Path.GetDirectoryName(file), xmlfilename, json, 0)
+                            output = BeZip(xmlcontent.OuterXml, tempdir, xmlfilename, json, 0)
 
                             If output = "OK" Then
-                                xmlfilename = Path.GetDirectoryName(file) & "\" & xmlfilename & ".zip"
+                                xmlfilename = tempdir & xmlfilename & ".zip"
                                 If FileLen(xmlfilename) > maxfilesizein Then
                                     tomor = True
                                     len = FileLen(xmlfilename)
@@ -943,7 +943,7 @@ kovetkezo:
                             Dim output As String = BeZip(xmlcontent.OuterXml, tempdir, filenev, json, 0)
                             If Not output = "OK" Then Throw New Exception(output)
                             Try
-                                System.IO.File.Delete(fn)
+                                If tomor Or kiegyeztetes Then System.IO.File.Delete(fn)
                             Catch ex As Exception
 
                             End Try
@@ -971,7 +971,7 @@ kovetkezo:
                     Dim wholeFileBinary() As Byte
                     Try
                         Dim sourcewholeFile As New System.IO.FileStream(beolvas, IO.FileMode.Open, IO.FileAccess.Read)
-                        ReDim wholeFileBinary(CInt(sourcewholeFile.Length))
+                        ReDim wholeFileBinary(CInt(sourcewholeFile.Length) - 1)
                         Dim bytesRead As Long = sourcewholeFile.Read(wholeFileBinary, 0, CInt(sourcewholeFile.Length))
                         sourcewholeFile.Close()
                     Catch ex As Exception

@@ -5,6 +5,7 @@
 ' receives in the data folder, by tax number:
 '   <data>\<adoszam>\partner.xml              the partner list PART-OUT returns (put there by hand)
 '   <data>\<adoszam>\<function>\<n>.xml       the documents the ZIP functions received
+'   <data>\<adoszam>\<function>\zip\<n>.zip   the zip each of them came in, byte for byte
 '   <data>\<adoszam>\<package mode>\<fname>   the files A00_FILE accepted
 Imports System.Net
 
@@ -75,8 +76,10 @@ Module XmlServiceStub
         Dim tag As String = If(xml.DocumentElement.Name = "szamlak", "szamla", If(xml.DocumentElement.Name = "kiegyenlites", "tetel", ""))
         If tag = "" Then Return "ERROR|Ismeretlen gyökérelem: " & xml.DocumentElement.Name
         Dim mappa As String = Path.Combine(adat, Adoszam, reszek(0))
-        Directory.CreateDirectory(mappa)
-        xml.Save(Path.Combine(mappa, (Directory.GetFiles(mappa).Length + 1) & ".xml"))
+        Directory.CreateDirectory(Path.Combine(mappa, "zip"))
+        Dim n As Integer = Directory.GetFiles(mappa).Length + 1
+        xml.Save(Path.Combine(mappa, n & ".xml"))
+        File.WriteAllBytes(Path.Combine(mappa, "zip", n & ".zip"), Convert.FromBase64String(XMLData))
         Return "OK|" & reszek(0) & ";ZIP|" & String.Join(";", reszek.Skip(2)) & "|" & xml.DocumentElement.SelectNodes(tag).Count & " " & tag
     End Function
 

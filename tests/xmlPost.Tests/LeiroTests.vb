@@ -36,6 +36,7 @@ Public Class LeiroTests
         Using svc As New Szolgaltatas
             Dim dir As String = Telepit(), be As String = Forras("egy.XML", "<szamla><szamlaszam>X1</szamlaszam><megj>A & B</megj></szamla>")
             Fajl(be, "ket.XML", "<?xml version=""1.0"" encoding=""iso-8859-2""?><szamlak><szamla><szamlaszam>Árvíztűrő</szamlaszam></szamla><szamla /></szamlak>", Text.Encoding.GetEncoding("iso-8859-2"))
+            Fajl(be, "ketto.XML", "<csomag><szamla><szamlaszam>K1</szamlaszam></szamla><szamla><szamlaszam>K2</szamlaszam></szamla></csomag>")
             Fajl(be, "kiterjesztes99.XML", "<csomag><szamla /><extension><group id=""99""><kv a=""1"" /></group></extension></csomag>")
             Fajl(be, "kiterjesztes.XML", "<csomag><szamla /><extension><grp template=""csoport"" id=""G1"" label=""Csop""><tetel id=""T1""><kv k=""x"" /></tetel><tetel id=""T2"" /><kv k=""y"" /></grp>" &
                  "<o template=""oszamla"" id=""O1""><sor k=""z"" /></o></extension></csomag>")
@@ -44,6 +45,7 @@ Public Class LeiroTests
             Dim kapott As Func(Of String, XmlDocument) = Function(nev) Xml(Path.Combine(svc.Adat, Adoszam, "SZAMLA-VP", nev))
             Assert.Equal("A & B", kapott("egy.XML").SelectSingleNode("szamlak/szamla[@ID='1']/megj").InnerText)
             Assert.Equal("Árvíztűrő", kapott("ket.XML").SelectSingleNode("szamlak/szamla/szamlaszam").InnerText)
+            Assert.Equal({"K1", "K2"}, kapott("ketto.XML").SelectNodes("szamlak/szamla/szamlaszam").Cast(Of XmlNode).Select(Function(n) n.InnerText))
             Assert.Equal("<extension><kv a=""1"" oszamlaid="""" /></extension>", kapott("kiterjesztes99.XML").SelectSingleNode("szamlak/szamla[@ID='1']/extension").OuterXml)
             Assert.Equal("<extension><kv tetelid=""T1"" groupid=""G1"" groupnev=""Csop"" k=""x"" /><kv tetelid=""T2"" groupid=""G1"" groupnev=""Csop"" /><kv groupid=""G1"" k=""y"" /><sor oszamlaid=""O1"" k=""z"" /></extension>",
                          kapott("kiterjesztes.XML").SelectSingleNode("szamlak/szamla/extension").OuterXml)

@@ -35,6 +35,7 @@ Public Class SzamlaPostTests
             Assert.Contains(valasz, Naplo(dir))
             Assert.Equal("", Hibatxt(dir))
             Assert.Contains("Árvíztűrő", Xml(Assert.Single(svc.Kapott(Adoszam, funkcio))).InnerText)
+            Assert.Equal(File.ReadAllBytes(zip), File.ReadAllBytes(Path.Combine(svc.Adat, Adoszam, funkcio, "zip", "1.zip")))
         End Using
     End Sub
 
@@ -52,8 +53,10 @@ Public Class SzamlaPostTests
             Dim dir As String = Telepit()
             Dim pdf As String = Fajl(dir, "melleklet.pdf", "%PDF-1.4 melléklet")
             Dim zip As String = ZipFajl(dir, "csomag.zip", "<szamlak NO=""1""><szamla ID=""1""><csatoltfile>1</csatoltfile></szamla><csatoltfileok><file ID=""1""><filename>melleklet.pdf</filename><data>" & pdf & "</data></file></csatoltfileok></szamlak>")
+            Dim eredeti As Byte() = File.ReadAllBytes(zip)
             XmlPost(dir, zip & ";ATT", svc.Url, Adoszam, "AZ1")
             Assert.Equal(Convert.ToBase64String(File.ReadAllBytes(pdf)), Xml(Assert.Single(svc.Kapott(Adoszam, "SZAMLA-POST"))).SelectSingleNode("szamlak/csatoltfileok/file/data").InnerText)
+            Assert.Equal(eredeti, File.ReadAllBytes(zip))
 
             zip = ZipFajl(dir, "csomag2.zip", Ketszamla)
             XmlPost(dir, zip & ";ATT", svc.Url, Adoszam, "AZ1")
@@ -126,6 +129,12 @@ Public Class SzamlaPostTests
                 XmlPost(dir, ZipFajl(dir, "csomag.zip", Ketszamla) & ";PROXY:127.0.0.1:" & port & ":tartomany", url, Adoszam, "AZ1")
                 Assert.Contains("OK|SZAMLA-POST;ZIP||2 szamla", Naplo(dir))
                 Assert.Contains("POST " & url, File.ReadAllText(naplofajl))
+
+                ' A00_FILE at the URL: option, path as given.
+                Dim be As String = UjMappa()
+                Fajl(be, "a.PDF", "%PDF-1.4 a")
+                XmlPost(dir, be & ";MODE:PDF;DESC:A;PROXY:127.0.0.1:" & port & ":tartomany;URL:" & url & "Wmxml.asmx", url, Adoszam, "AZ1")
+                Assert.Contains("POST " & url & "Wmxml.asmx", File.ReadAllText(naplofajl))
             Finally
                 proxy.Kill()
             End Try
