@@ -382,7 +382,7 @@ Public Class CFixTXT
                                                 If akterteke Is Nothing Then
                                                     child.ParentNode.ParentNode.ParentNode.AppendChild(celelem)
                                                 Else
-                                                    akterteke.SelectSingleNode(child.ParentNode.Name).InnerText = Ertek
+                                                    akterteke.SelectSingleNode(child.ParentNode.Name).InnerText = celelem.SelectSingleNode(child.ParentNode.Name).InnerText
                                                 End If
                                             End If
                                             akttabla += 1

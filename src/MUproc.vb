@@ -26,6 +26,7 @@ Module MUproc
                     length = fs.Read(byteArray, 0, fs.Length) 'Ebben az esetben nyugodtan lehet 32 bites intből az array hossza
                     fs.Close()
                 Catch ex As Exception
+                    If Not fs Is Nothing Then fs.Close()
                     Return "Hiba a" & fpath & " file megnyitásakor: " & ex.Message
                 End Try
                 Try
@@ -77,8 +78,9 @@ Module MUproc
             End If
         Catch ex As Exception
             Return zip.LastErrorText
+        Finally
+            zip.Dispose()
         End Try
-        zip.Dispose()
 
         Return "OK"
     End Function

@@ -924,10 +924,11 @@ kovetkezo:
 
                     If kiegyeztetes Then
                         Try
-                            If xmlcontent.SelectNodes("kiegyenlites") Is Nothing Then Throw New Exception("Az XML nem <kiegyenlites> node-al kezdődik!")
+                            If xmlcontent.SelectNodes("kiegyenlites").Count = 0 Then Throw New Exception("Az XML nem <kiegyenlites> node-al kezdődik!")
                             funkci = "KIEGY-IN;ZIP"
                             xmltarolo.Clear()
-                            kiegysplitter(xmlcontent, 1000, json, args(3), tempdir, xmltarolo)
+                            Dim darabolas As String = kiegysplitter(xmlcontent, 1000, json, args(3), tempdir, xmltarolo)
+                            If darabolas <> "OK" Then Throw New Exception(darabolas)
                         Catch ex As Exception
                             hiba.Add("Hiba a kiegyenlítések előkészítésekor: " & ex.Message)
                             GoTo kimegy
