@@ -16,7 +16,7 @@ Public Class main
     Dim dbinsert As Boolean = True
     Dim vanftp As Boolean = False
     Dim ftp_mode As String = ""
-    Dim pus As String = "", ppa As String = "", pip As String = "", ppo As Integer = 80, pdo As String = ""
+    Dim proxyuser As String = "", proxypassw As String = "", proxyip As String = "", proxyport As Integer = 80, proxydomain As String = ""
     Dim logpath As String = System.AppDomain.CurrentDomain.BaseDirectory & "XMLPOSTLOG\" & Now.ToString("yy-MM-dd")
     Dim hiba As New ArrayList
     Dim log As New ArrayList
@@ -51,9 +51,9 @@ Public Class main
                     log.Add(Now.ToString("HH:mm:ss") & " - proxy beállítás aktív")
                     Dim proxy() As String = Split(item, ":")
                     If proxy.Count >= 4 Then
-                        pip = proxy(1) : ppo = proxy(2) : pdo = proxy(3)
+                        proxyip = proxy(1) : proxyport = proxy(2) : proxydomain = proxy(3)
                         If proxy.Count = 6 Then
-                            pus = proxy(4) : ppa = proxy(5)
+                            proxyuser = proxy(4) : proxypassw = proxy(5)
                         End If
                     Else
                         hiba.Add("Hiányzó adat a proxy beállításokhoz")
@@ -73,7 +73,7 @@ befut:
         If hibakilep Then GoTo kimegy
 
         Dim par As String = ""
-        For Each pel As String In args : par += " " & pel : Next
+        For Each arg As String In args : par += " " & arg : Next
         log.Add(Now.ToString("HH:mm:ss") & " - hívás:" & par)
 
 
@@ -93,7 +93,7 @@ befut:
                 GoTo kimegy
             End If
 
-            Dim json As String = ""
+            Dim encname As String = ""
 
             Try
                 If Not FileIO.FileSystem.DirectoryExists(System.AppDomain.CurrentDomain.BaseDirectory & "SZAMLATEMP") Then
@@ -104,10 +104,10 @@ befut:
             End Try
 
             Dim szamlap() As String = Split(args(1), ";")
-            Dim vannincs As Boolean = False
+            Dim vancsatolmany As Boolean = False
             Dim kiegyeztetes As Boolean = False
             Dim archiv As Boolean = False
-            Dim tomor As Boolean = False
+            Dim tulnagy As Boolean = False
             Dim mode As String = ""
             Dim desc As String = "A"
             Dim url As String = "http://xmlservice.invoices.example:9000/Wmxml.asmx"
@@ -116,11 +116,11 @@ befut:
             For Each szamlaitem As String In szamlap
 
                 If szamlaitem.ToUpper.Contains("ENC:") Then
-                    json = Split(szamlaitem, ":").Last
+                    encname = Split(szamlaitem, ":").Last
                 Else
                     Select Case Trim(szamlaitem).ToUpper
                         Case "ATT"
-                            vannincs = True
+                            vancsatolmany = True
                         Case "KIEGY"
                             kiegyeztetes = True
                         Case "ARCHIV"
@@ -410,12 +410,12 @@ befut:
                         If mode.ToUpper = "TXT" Or mode.ToUpper = "XML" Then
 
                             For pelda As Integer = 0 To xmlel.FileList.GetUpperBound(0)
-                                Dim titkos As String = xmlel.FileList(pelda, 0)
+                                Dim utf8file As String = xmlel.FileList(pelda, 0)
                                 Dim olvasas As Encoding
-                                If json = "" Then
+                                If encname = "" Then
                                     olvasas = Encoding.Default
                                 Else
-                                    olvasas = Encoding.GetEncoding(json)
+                                    olvasas = Encoding.GetEncoding(encname)
                                 End If
                                 Dim txtRead As New StreamReader(xmlel.FileList(pelda, 1), olvasas)
                                 Try
@@ -426,7 +426,7 @@ befut:
                                         Dim oxmlk As New XmlDocument
                                         Dim ox As New XmlDocument
 
-                                        str = StringToUtf8(str, json)
+                                        str = StringToUtf8(str, encname)
                                         str = XMLCharReplace(mode.ToUpper, str)
                                         ox.LoadXml(str)
                                         Dim szamlak As XmlNodeList = ox.GetElementsByTagName("szamlak")
@@ -467,24 +467,24 @@ befut:
 
                                                             If Not el.SelectSingleNode("group[@id='99']") Is Nothing Then
 
-                                                                Dim godi As XmlNode = el.SelectSingleNode("group[@id='99']")
+                                                                Dim group99 As XmlNode = el.SelectSingleNode("group[@id='99']")
                                                                 Dim str2 As String = ""
-                                                                For Each grandchild As XmlNode In godi.ChildNodes
+                                                                For Each grandchild As XmlNode In group99.ChildNodes
                                                                     str2 &= grandchild.OuterXml
                                                                 Next
                                                                 el.InnerXml = str2
-                                                                Dim zikam As Boolean = False
+                                                                Dim nincsoszamlaid As Boolean = False
                                                                 If el.GetElementsByTagName("kv")(0).Attributes.Count = 0 Then
-                                                                    zikam = True
+                                                                    nincsoszamlaid = True
                                                                 Else
                                                                     If el.GetElementsByTagName("kv")(0).Attributes("oszamlaid") Is Nothing Then
-                                                                        zikam = True
+                                                                        nincsoszamlaid = True
                                                                     End If
                                                                 End If
-                                                                If zikam Then
-                                                                    Dim zkok As XmlAttribute = ox.CreateAttribute("oszamlaid")
-                                                                    zkok.Value = ""
-                                                                    el.GetElementsByTagName("kv")(0).Attributes.Append(zkok)
+                                                                If nincsoszamlaid Then
+                                                                    Dim oszamlaidattr As XmlAttribute = ox.CreateAttribute("oszamlaid")
+                                                                    oszamlaidattr.Value = ""
+                                                                    el.GetElementsByTagName("kv")(0).Attributes.Append(oszamlaidattr)
                                                                 End If
                                                             End If
 
@@ -503,11 +503,11 @@ befut:
                                                                                                 Dim kv As XmlNodeList = lis.SelectNodes("kv")
                                                                                                 If kv.Count > 0 Then
                                                                                                     For Each key As XmlNode In kv
-                                                                                                        Dim kis As String = key.OuterXml
-                                                                                                        If kis.IndexOf(key.Name) > 0 Then
-                                                                                                            kis = kis.Insert(kis.IndexOf(key.Name) + key.Name.Length, " tetelid='" & lis.Attributes("id").Value & "' groupid='" & chrd.Attributes("id").Value & "' groupnev='" & chrd.Attributes("label").Value & "'  oszamlaid='" & grandchild.Attributes("id").Value & "' ")
+                                                                                                        Dim kvxml As String = key.OuterXml
+                                                                                                        If kvxml.IndexOf(key.Name) > 0 Then
+                                                                                                            kvxml = kvxml.Insert(kvxml.IndexOf(key.Name) + key.Name.Length, " tetelid='" & lis.Attributes("id").Value & "' groupid='" & chrd.Attributes("id").Value & "' groupnev='" & chrd.Attributes("label").Value & "'  oszamlaid='" & grandchild.Attributes("id").Value & "' ")
                                                                                                         End If
-                                                                                                        mxml &= kis
+                                                                                                        mxml &= kvxml
                                                                                                     Next
                                                                                                 Else
                                                                                                     mxml &= "<kv tetelid='" & lis.Attributes("id").Value & "' groupid='" & chrd.Attributes("id").Value & "' groupnev='" & chrd.Attributes("label").Value & "'  oszamlaid='" & grandchild.Attributes("id").Value & "' />"
@@ -516,11 +516,11 @@ befut:
                                                                                             Dim kv2 As XmlNodeList = chrd.SelectNodes("kv")
 
                                                                                             For Each key As XmlNode In kv2
-                                                                                                Dim kis As String = key.OuterXml
-                                                                                                If kis.IndexOf(key.Name) > 0 Then
-                                                                                                    kis = kis.Insert(kis.IndexOf(key.Name) + key.Name.Length, " groupid='" & chrd.Attributes("id").Value & "'  oszamlaid='" & grandchild.Attributes("id").Value & "' ")
+                                                                                                Dim kvxml As String = key.OuterXml
+                                                                                                If kvxml.IndexOf(key.Name) > 0 Then
+                                                                                                    kvxml = kvxml.Insert(kvxml.IndexOf(key.Name) + key.Name.Length, " groupid='" & chrd.Attributes("id").Value & "'  oszamlaid='" & grandchild.Attributes("id").Value & "' ")
                                                                                                 End If
-                                                                                                mxml &= kis
+                                                                                                mxml &= kvxml
                                                                                             Next
                                                                                             GoTo kihagy1
                                                                                         End If
@@ -541,11 +541,11 @@ kihagy1:
                                                                                     Dim kv As XmlNodeList = lis.SelectNodes("kv")
                                                                                     If kv.Count > 0 Then
                                                                                         For Each key As XmlNode In kv
-                                                                                            Dim kis As String = key.OuterXml
-                                                                                            If kis.IndexOf(key.Name) > 0 Then
-                                                                                                kis = kis.Insert(kis.IndexOf(key.Name) + key.Name.Length, " tetelid='" & lis.Attributes("id").Value & "' groupid='" & grandchild.Attributes("id").Value & "' groupnev='" & grandchild.Attributes("label").Value & "' ")
+                                                                                            Dim kvxml As String = key.OuterXml
+                                                                                            If kvxml.IndexOf(key.Name) > 0 Then
+                                                                                                kvxml = kvxml.Insert(kvxml.IndexOf(key.Name) + key.Name.Length, " tetelid='" & lis.Attributes("id").Value & "' groupid='" & grandchild.Attributes("id").Value & "' groupnev='" & grandchild.Attributes("label").Value & "' ")
                                                                                             End If
-                                                                                            mxml &= kis
+                                                                                            mxml &= kvxml
                                                                                         Next
                                                                                     Else
                                                                                         mxml &= "<kv tetelid='" & lis.Attributes("id").Value & "' groupid='" & grandchild.Attributes("id").Value & "' groupnev='" & grandchild.Attributes("label").Value & "' />"
@@ -555,11 +555,11 @@ kihagy1:
                                                                                 Dim kv2 As XmlNodeList = grandchild.SelectNodes("kv")
 
                                                                                 For Each key As XmlNode In kv2
-                                                                                    Dim kis As String = key.OuterXml
-                                                                                    If kis.IndexOf(key.Name) > 0 Then
-                                                                                        kis = kis.Insert(kis.IndexOf(key.Name) + key.Name.Length, " groupid='" & grandchild.Attributes("id").Value & "'")
+                                                                                    Dim kvxml As String = key.OuterXml
+                                                                                    If kvxml.IndexOf(key.Name) > 0 Then
+                                                                                        kvxml = kvxml.Insert(kvxml.IndexOf(key.Name) + key.Name.Length, " groupid='" & grandchild.Attributes("id").Value & "'")
                                                                                     End If
-                                                                                    mxml &= kis
+                                                                                    mxml &= kvxml
                                                                                 Next
                                                                                 GoTo kihagy2
                                                                             End If
@@ -607,7 +607,7 @@ kihagy2:
                                         oxmlk.InsertBefore(xmlDeclaration, rootElement)
                                         str = oxmlk.OuterXml
                                     End If
-                                    Using sw As StreamWriter = New StreamWriter(titkos, False, System.Text.Encoding.UTF8)
+                                    Using sw As StreamWriter = New StreamWriter(utf8file, False, System.Text.Encoding.UTF8)
                                         sw.Write(str)
                                         sw.Close()
                                     End Using
@@ -641,29 +641,29 @@ kihagy:
                         End If
                         Dim ki As String = ""
                         Try
-                            Dim kurvanagy As New webmakexml_a00.WebMakeXML
-                            kurvanagy.Timeout = srvtimeout
+                            Dim webmakexml As New webmakexml_a00.WebMakeXML
+                            webmakexml.Timeout = srvtimeout
                             If kellproxy Then
-                                Dim ProxyObject As WebProxy = New WebProxy(pip, ppo)
+                                Dim ProxyObject As WebProxy = New WebProxy(proxyip, proxyport)
                                 System.Net.ServicePointManager.Expect100Continue = False
                                 Dim ProxyCred As New System.Net.NetworkCredential
-                                ProxyCred.Domain = pdo
-                                If Not pus = "" And Not ppa = "" Then
-                                    ProxyCred.UserName = pus
-                                    ProxyCred.Password = ppa
+                                ProxyCred.Domain = proxydomain
+                                If Not proxyuser = "" And Not proxypassw = "" Then
+                                    ProxyCred.UserName = proxyuser
+                                    ProxyCred.Password = proxypassw
                                     ProxyObject.Credentials = ProxyCred
                                 Else
                                     ProxyObject.Credentials = System.Net.CredentialCache.DefaultCredentials
                                 End If
 
-                                kurvanagy.Proxy = ProxyObject
+                                webmakexml.Proxy = ProxyObject
 
                             End If
-                            kurvanagy.Url = url
+                            webmakexml.Url = url
 
-                            If Not kurvanagy.Url.IndexOf("https") = -1 Then
+                            If Not webmakexml.Url.IndexOf("https") = -1 Then
                                 If IO.File.Exists(System.AppDomain.CurrentDomain.BaseDirectory & "\cert.cer") Then
-                                    kurvanagy.ClientCertificates.Add(New System.Security.Cryptography.X509Certificates.X509Certificate2(System.AppDomain.CurrentDomain.BaseDirectory & "\cert.cer"))
+                                    webmakexml.ClientCertificates.Add(New System.Security.Cryptography.X509Certificates.X509Certificate2(System.AppDomain.CurrentDomain.BaseDirectory & "\cert.cer"))
                                     log.Add(Now.ToString("HH:mm:ss") & " - SERVICE : HTTPS hívás.....")
                                 Else
                                     Throw New Exception(System.AppDomain.CurrentDomain.BaseDirectory & "\cert.cer állomány nem létezik!")
@@ -690,18 +690,18 @@ kihagy:
                             If dbinsert Then sendcmd &= ";DATABASE"
                             If Not ftp_mode = "" Then sendcmd &= ";" & ftp_mode
                             If Not adminemail = "" Then sendcmd &= ";EMAIL:" & adminemail
-                            Dim zip As String = kurvanagy.A00_FILE(strencname, sendcmd, args(3), -1, True, args(4))
+                            Dim valasz As String = webmakexml.A00_FILE(strencname, sendcmd, args(3), -1, True, args(4))
 
-                            If zip <> "" Then
+                            If valasz <> "" Then
                                 Try
                                     Dim OrigXMLdoc As New XmlDocument
                                     Dim rootNode As XmlNode = OrigXMLdoc.CreateElement("webmakexml")
-                                    rootNode.InnerXml = zip
+                                    rootNode.InnerXml = valasz
                                     OrigXMLdoc.AppendChild(rootNode)
                                     Dim sxml As XmlNodeList = OrigXMLdoc.SelectNodes("webmakexml/servicelog/fname")
 
                                     If sxml.Count < 1 Then
-                                        hiba.Add(zip)
+                                        hiba.Add(valasz)
                                         Throw New Exception
                                     End If
 
@@ -709,9 +709,9 @@ kihagy:
                                         xmlel.FileList(honnan, 0) = logpath & "\FILES_OK\"
                                     Next
                                     For Each sn As XmlNode In sxml
-                                        Dim hova As String = sn.InnerText.ToUpper
+                                        Dim hibasfnev As String = sn.InnerText.ToUpper
                                         For honnan As Integer = 0 To xmlel.FileList.GetUpperBound(0)
-                                            If Path.GetFileName(xmlel.FileList(honnan, 1)).ToUpper = hova Then
+                                            If Path.GetFileName(xmlel.FileList(honnan, 1)).ToUpper = hibasfnev Then
                                                 xmlel.FileList(honnan, 0) = logpath & "\FILES_ERROR\"
                                                 Exit For
                                             End If
@@ -727,7 +727,7 @@ kihagy:
                                     Next
                                     Throw New Exception("A hibás file-ok azonosítása nem sikerült, minden állomány az ERROR könyvtárba másolódik")
                                 End Try
-                                Throw New Exception(zip)
+                                Throw New Exception(valasz)
                             End If
 
                         Catch ex As Exception
@@ -770,7 +770,7 @@ kovetkezo:
             If Not mode = "" And desc = "F" Then
                 If Not mode = "TXT" Then hiba.Add("Fix pozíciós feldolgozásnál a bemeneti állomány csak txt lehet") : GoTo kimegy
                 Try
-                    Dim plussz As CFixTXT
+                    Dim fixtxt As CFixTXT
                     Dim outdoc As New XmlDocument
                     outdoc.LoadXml("<szamlak NO=""""></szamlak>")
                     Dim sh As String = "utf-8"
@@ -781,37 +781,37 @@ kovetkezo:
                         Dim fixfileok() As String = If(konyvtar, Directory.GetFiles(file, "*." & fileext), {file})
                         If fixfileok.Count > 0 Then
                             Dim x As Integer = 1
-                            For Each cik As String In fixfileok
-                                Dim hk As String = ""
-                                log.Add(Now.ToString("HH:mm:ss") & " - " & cik & "feldolgozása folyamatban")
-                                json = ""
-                                plussz = New CFixTXT(cik, hk, json)
-                                If Not hk = "" Then
-                                    hiba.Add(hk)
+                            For Each fixfile As String In fixfileok
+                                Dim hibamsg As String = ""
+                                log.Add(Now.ToString("HH:mm:ss") & " - " & fixfile & "feldolgozása folyamatban")
+                                encname = ""
+                                fixtxt = New CFixTXT(fixfile, hibamsg, encname)
+                                If Not hibamsg = "" Then
+                                    hiba.Add(hibamsg)
                                     GoTo kimegy
                                 End If
 
-                                hk = plussz.feldolgoz(Nothing, 0, 0, 1, Nothing)
-                                If Not hk = "OK" Then hiba.Add(hk) : GoTo kimegy
-                                hk = plussz.attr_rendez(Nothing, 0)
-                                If Not hk = "OK" Then hiba.Add(hk) : GoTo kimegy
-                                If Not plussz.XMLOUT.SelectSingleNode("szamla") Is Nothing Then
-                                    Dim xmlatrib As XmlAttribute = plussz.XMLOUT.CreateAttribute("ID")
+                                hibamsg = fixtxt.feldolgoz(Nothing, 0, 0, 1, Nothing)
+                                If Not hibamsg = "OK" Then hiba.Add(hibamsg) : GoTo kimegy
+                                hibamsg = fixtxt.attr_rendez(Nothing, 0)
+                                If Not hibamsg = "OK" Then hiba.Add(hibamsg) : GoTo kimegy
+                                If Not fixtxt.XMLOUT.SelectSingleNode("szamla") Is Nothing Then
+                                    Dim xmlatrib As XmlAttribute = fixtxt.XMLOUT.CreateAttribute("ID")
                                     xmlatrib.Value = x.ToString
-                                    plussz.XMLOUT.SelectSingleNode("szamla").Attributes.Append(xmlatrib)
+                                    fixtxt.XMLOUT.SelectSingleNode("szamla").Attributes.Append(xmlatrib)
                                 Else
                                     hiba.Add("Hiányzó <szamla> mező az XML-ben. " & x.ToString & " számlánál")
                                     GoTo kimegy
                                 End If
                                 Try
                                     outdoc.LoadXml("<szamlak NO=""""></szamlak>")
-                                    outdoc.SelectSingleNode("szamlak").AppendChild(outdoc.ImportNode(plussz.XMLOUT.DocumentElement, True))
+                                    outdoc.SelectSingleNode("szamlak").AppendChild(outdoc.ImportNode(fixtxt.XMLOUT.DocumentElement, True))
                                     outdoc.SelectSingleNode("szamlak").Attributes("NO").Value = "1"
-                                    json = "utf-8"
+                                    encname = "utf-8"
                                     outdoc.Save(tempdir & "tempout_" & x.ToString & ".xml")
                                     Dim output As String = ""
                                     Dim fnev As String = ""
-                                    output = BeZip(outdoc.OuterXml, tempdir, "tempout_" & x.ToString, json, 0)
+                                    output = BeZip(outdoc.OuterXml, tempdir, "tempout_" & x.ToString, encname, 0)
                                     If output = "OK" Then
                                         fnev = tempdir & "tempout_" & x.ToString & ".zip"
                                     Else
@@ -831,7 +831,7 @@ kovetkezo:
                                     GoTo kimegy
                                 End Try
 
-                                log.Add(Now.ToString("HH:mm:ss") & " - " & cik & "feldolgozása kész")
+                                log.Add(Now.ToString("HH:mm:ss") & " - " & fixfile & "feldolgozása kész")
 
                                 x += 1
                             Next
@@ -856,7 +856,7 @@ kovetkezo:
 
                 len = FileLen(file)
                 If len > maxfilesizein Then
-                    tomor = True
+                    tulnagy = True
                 Else
                     If xmlout.Count > 0 Then
                         xmltarolo.AddRange(xmlout)
@@ -865,9 +865,9 @@ kovetkezo:
                     End If
                 End If
 
-                If vannincs Or kiegyeztetes Or tomor Then
+                If vancsatolmany Or kiegyeztetes Or tulnagy Then
                     Try
-                        If Not Unzip(file, Nothing, "", zipcontent, json) Then Throw New Exception
+                        If Not Unzip(file, Nothing, "", zipcontent, encname) Then Throw New Exception
                     Catch ex As Exception
                         hiba.Add("Hiba a zip file kicsomagolásakor" & ex.Message)
                         GoTo kimegy
@@ -881,7 +881,7 @@ kovetkezo:
                         GoTo kimegy
                     End Try
 
-                    If vannincs Then
+                    If vancsatolmany Then
                         Dim output As String = ""
                         Try
                             Dim file64 As XmlNodeList = xmlcontent.SelectNodes("szamlak/csatoltfileok/file")
@@ -896,12 +896,12 @@ kovetkezo:
                                 Throw New Exception("Az XML-ben hibásan, vagy nincsenek megjelölve csatolandó állományok!")
                             End If
                             Dim xmlfilename As String = Path.GetFileName(Path.GetFileNameWithoutExtension(file))
-                            output = BeZip(xmlcontent.OuterXml, tempdir, xmlfilename, json, 0)
+                            output = BeZip(xmlcontent.OuterXml, tempdir, xmlfilename, encname, 0)
 
                             If output = "OK" Then
                                 xmlfilename = tempdir & xmlfilename & ".zip"
                                 If FileLen(xmlfilename) > maxfilesizein Then
-                                    tomor = True
+                                    tulnagy = True
                                     len = FileLen(xmlfilename)
                                     System.IO.File.Delete(xmlfilename)
                                 End If
@@ -916,10 +916,10 @@ kovetkezo:
 
                     End If
 
-                    If tomor Then
+                    If tulnagy Then
                         Dim darab As Integer = 1
                         xmltarolo.Clear()
-                        If Not XMLSplitter(xmlcontent, maxfilesizein, xmltarolo, json, darab) Then hiba.Add("Hiba a nagyméretű állomány darabolásakor") : GoTo kimegy
+                        If Not XMLSplitter(xmlcontent, maxfilesizein, xmltarolo, encname, darab) Then hiba.Add("Hiba a nagyméretű állomány darabolásakor") : GoTo kimegy
                     End If
 
                     If kiegyeztetes Then
@@ -927,7 +927,7 @@ kovetkezo:
                             If xmlcontent.SelectNodes("kiegyenlites").Count = 0 Then Throw New Exception("Az XML nem <kiegyenlites> node-al kezdődik!")
                             funkci = "KIEGY-IN;ZIP"
                             xmltarolo.Clear()
-                            Dim darabolas As String = kiegysplitter(xmlcontent, 1000, json, args(3), tempdir, xmltarolo)
+                            Dim darabolas As String = kiegysplitter(xmlcontent, 1000, encname, args(3), tempdir, xmltarolo)
                             If darabolas <> "OK" Then Throw New Exception(darabolas)
                         Catch ex As Exception
                             hiba.Add("Hiba a kiegyenlítések előkészítésekor: " & ex.Message)
@@ -939,12 +939,12 @@ kovetkezo:
                     Dim xmltarolo2 As New List(Of String)
                     For Each fn As String In xmltarolo
                         Try
-                            If tomor Or kiegyeztetes Then xmlcontent.Load(fn)
+                            If tulnagy Or kiegyeztetes Then xmlcontent.Load(fn)
                             Dim filenev As String = System.IO.Path.GetFileNameWithoutExtension(System.IO.Path.GetFileName(fn)) & Now.ToString("HHmmss-FF")
-                            Dim output As String = BeZip(xmlcontent.OuterXml, tempdir, filenev, json, 0)
+                            Dim output As String = BeZip(xmlcontent.OuterXml, tempdir, filenev, encname, 0)
                             If Not output = "OK" Then Throw New Exception(output)
                             Try
-                                If tomor Or kiegyeztetes Then System.IO.File.Delete(fn)
+                                If tulnagy Or kiegyeztetes Then System.IO.File.Delete(fn)
                             Catch ex As Exception
 
                             End Try
@@ -993,8 +993,8 @@ kovetkezo:
                         If Not check And Not funkci.Contains(";CHECK:false") Then
                             funkci &= ";CHECK:false"
                         End If
-                        If Not json = "" Then
-                            ret = xmlservicecall(zipcontent, funkci & ";enc:" & json, args(3), adminemail, args(4))
+                        If Not encname = "" Then
+                            ret = xmlservicecall(zipcontent, funkci & ";enc:" & encname, args(3), adminemail, args(4))
                         Else
                             ret = xmlservicecall(zipcontent, funkci, args(3), adminemail, args(4))
                         End If
@@ -1020,7 +1020,7 @@ kimegy:
 
 
         Try
-            Dim maszserr As Boolean = (hiba.Count > 1)
+            Dim vanhiba As Boolean = (hiba.Count > 1)
             Dim partnerrs As Boolean = (partnerhiba.Count > 1)
 
 
@@ -1041,7 +1041,7 @@ kimegy:
                     For Each item As String In log
                         swlogger.WriteLine(item)
                     Next
-                    If maszserr Then
+                    If vanhiba Then
                         For Each item As String In hiba
                             swlogger.WriteLine(item)
                         Next
@@ -1068,7 +1068,7 @@ kimegy:
                 End Try
 
             End If
-            If maszserr Then
+            If vanhiba Then
                 Dim swh As StreamWriter = New StreamWriter(hibaneve, False, System.Text.Encoding.Default)
                 For Each item As String In hiba
                     swh.WriteLine(item)
@@ -1080,7 +1080,7 @@ kimegy:
                     System.IO.File.Delete(System.AppDomain.CurrentDomain.BaseDirectory & "SZAMLATEMP\hiba.txt")
                 Catch ex As Exception
                     hiba.Add(ex.Message)
-                    maszserr = True
+                    vanhiba = True
                 End Try
             End If
 
@@ -1091,7 +1091,7 @@ kimegy:
                 Dim psi As System.Diagnostics.ProcessStartInfo = New System.Diagnostics.ProcessStartInfo("XMLPostLogshow.exe")
                 psi.WindowStyle = System.Diagnostics.ProcessWindowStyle.Normal
                 psi.UseShellExecute = False
-                psi.Arguments = maszserr.ToString & " " & partnerrs.ToString & " """ & filename.ToString & """ """ & hibaneve.ToString & """ """ & logshow.Replace("""", "") & """"
+                psi.Arguments = vanhiba.ToString & " " & partnerrs.ToString & " """ & filename.ToString & """ """ & hibaneve.ToString & """ """ & logshow.Replace("""", "") & """"
 
                 System.Diagnostics.Process.Start(psi)
 
@@ -1143,14 +1143,14 @@ kimegy:
                 If outdir = "" Then
                     Dim xzip As Chilkat.ZipEntry = zip.GetEntryByIndex(0)
                     If encname = "" Then
-                        Dim cc As String = "utf-8", ftitkos As Encoding
+                        Dim cc As String = "utf-8", kodolas As Encoding
                         zipcontent = xzip.InflateToString3(cc)
                         Try
                             cc = zipcontent.Substring(zipcontent.IndexOf("encoding=", StringComparison.OrdinalIgnoreCase), zipcontent.IndexOf(">") - zipcontent.IndexOf("encoding=", StringComparison.OrdinalIgnoreCase))
                             cc = cc.Substring(cc.IndexOf("""") + 1, cc.LastIndexOf("""") - (cc.IndexOf("""") + 1))
-                            ftitkos = Nothing
+                            kodolas = Nothing
                             Try
-                                ftitkos = Encoding.GetEncoding(cc)
+                                kodolas = Encoding.GetEncoding(cc)
                             Catch ex As Exception
                                 cc = "utf-8"
                             End Try
@@ -1168,14 +1168,14 @@ kimegy:
                 If res Then
                     Dim xzip As Chilkat.ZipEntry = zip.GetEntryByIndex(0)
                     If encname = "" Then
-                        Dim cc As String = "utf-8", ftitkos As Encoding
+                        Dim cc As String = "utf-8", kodolas As Encoding
                         zipcontent = xzip.InflateToString3(cc)
                         Try
                             cc = zipcontent.Substring(zipcontent.IndexOf("encoding=", StringComparison.OrdinalIgnoreCase), zipcontent.IndexOf(">") - zipcontent.IndexOf("encoding=", StringComparison.OrdinalIgnoreCase))
                             cc = cc.Substring(cc.IndexOf("""") + 1, cc.LastIndexOf("""") - (cc.IndexOf("""") + 1))
-                            ftitkos = Nothing
+                            kodolas = Nothing
                             Try
-                                ftitkos = Encoding.GetEncoding(cc)
+                                kodolas = Encoding.GetEncoding(cc)
                             Catch ex As Exception
                                 cc = "utf-8"
                             End Try
@@ -1204,11 +1204,11 @@ kimegy:
 
 
             Dim sorozat As Integer = 1
-            Dim NODE As Integer = 0
+            Dim szamladb As Integer = 0
             Dim xmlnodes As XmlNodeList = origxml.SelectNodes("szamlak/szamla")
-            NODE = xmlnodes.Count
+            szamladb = xmlnodes.Count
 
-            If NODE = 1 And filesize > maxfilesizein Then Throw New Exception("Az XML nem darabolható, és mérete túl nagy")
+            If szamladb = 1 And filesize > maxfilesizein Then Throw New Exception("Az XML nem darabolható, és mérete túl nagy")
 
             Dim outdoc As New XmlDocument
             outdoc.LoadXml("<?xml version=""1.0"" encoding=""" & encname & """?><szamlak NO=""""></szamlak>")
@@ -1218,7 +1218,7 @@ kimegy:
             Dim xmlcsatolm2 As XmlElement = outdoc2.CreateElement("csatoltfileok")
 
             For Each szamlasor As XmlNode In xmlnodes
-                If sorozat <= NODE / 2 Then
+                If sorozat <= szamladb / 2 Then
                     If Not szamlaosszerak(outdoc, szamlasor) Then Throw New Exception("")
 
                     If Not szamlasor.SelectSingleNode("csatoltfile") Is Nothing Then
@@ -1256,7 +1256,7 @@ kimegy:
             outdoc.SelectSingleNode("szamlak").Attributes("NO").Value = outdoc.SelectNodes("szamlak/szamla").Count.ToString
             outdoc2.SelectSingleNode("szamlak").Attributes("NO").Value = outdoc2.SelectNodes("szamlak/szamla").Count.ToString
             Dim numdb As Integer = outdoc.SelectNodes("szamlak/szamla").Count + outdoc2.SelectNodes("szamlak/szamla").Count
-            If Not numdb = NODE Then Throw New Exception("Az új állományokba másolt számlák darabszáma (" & numdb.ToString & "), és az eredeti állományba lévő (" & NODE.ToString & ")nem egyezik")
+            If Not numdb = szamladb Then Throw New Exception("Az új állományokba másolt számlák darabszáma (" & numdb.ToString & "), és az eredeti állományba lévő (" & szamladb.ToString & ")nem egyezik")
 
             If xmlcsatolm.SelectNodes("file").Count > 0 Then outdoc.SelectSingleNode("szamlak").AppendChild(xmlcsatolm)
             If xmlcsatolm2.SelectNodes("file").Count > 0 Then outdoc2.SelectSingleNode("szamlak").AppendChild(xmlcsatolm2)
@@ -1331,7 +1331,7 @@ kimegy:
             Dim outdoc As New XmlDocument
 
 
-            For Each kiegyenlitesw As XmlNode In xmlnodes
+            For Each tetel As XmlNode In xmlnodes
                 If scount Mod maxdarab = 0 Then
                     If scount > 0 Then
                         outdoc.SelectSingleNode("kiegyenlites").Attributes("NO").Value = darab.ToString
@@ -1348,7 +1348,7 @@ kimegy:
                 Dim xmlatrib As XmlAttribute = outdoc.CreateAttribute("ID")
                 xmlatrib.Value = darab.ToString
                 xmlsz.Attributes.Append(xmlatrib)
-                xmlsz.InnerXml = kiegyenlitesw.InnerXml
+                xmlsz.InnerXml = tetel.InnerXml
                 outdoc.SelectSingleNode("kiegyenlites").AppendChild(xmlsz)
 
                 scount += 1
@@ -1370,7 +1370,7 @@ kimegy:
 
 #Region "Service call"
 
-    Private Function xmlservicecall(ByVal param1 As String, ByVal param2 As String, ByVal param3 As String, ByVal param4 As String, ByVal param5 As String) As String
+    Private Function xmlservicecall(ByVal xmldata As String, ByVal xmltype As String, ByVal adoszam As String, ByVal email As String, ByVal azonosito As String) As String
 
         Dim retstr As String = ""
 
@@ -1381,13 +1381,13 @@ kimegy:
             ServicePointManager.ServerCertificateValidationCallback = New System.Net.Security.RemoteCertificateValidationCallback(AddressOf ValidateServerCertificate)
 
             If kellproxy Then
-                Dim ProxyObject As WebProxy = New WebProxy(pip, ppo)
+                Dim ProxyObject As WebProxy = New WebProxy(proxyip, proxyport)
                 System.Net.ServicePointManager.Expect100Continue = False
                 Dim ProxyCred As New System.Net.NetworkCredential
-                ProxyCred.Domain = pdo
-                If Not pus = "" And Not ppa = "" Then
-                    ProxyCred.UserName = pus
-                    ProxyCred.Password = ppa
+                ProxyCred.Domain = proxydomain
+                If Not proxyuser = "" And Not proxypassw = "" Then
+                    ProxyCred.UserName = proxyuser
+                    ProxyCred.Password = proxypassw
                     ProxyObject.Credentials = ProxyCred
                 Else
                     ProxyObject.Credentials = System.Net.CredentialCache.DefaultCredentials
@@ -1403,7 +1403,7 @@ kimegy:
                 log.Add(Now.ToString("HH:mm:ss") & " - SERVICE : HTTP hívás.....")
             End If
 
-            retstr = wm.XMLRequest(param1, param2, param3, param4, param5)
+            retstr = wm.XMLRequest(xmldata, xmltype, adoszam, email, azonosito)
 
         Catch ex As Exception
             hiba.Add(ex.Message)
