@@ -23,16 +23,16 @@ Public Class CFixTXT
     End Property
 
     ''' <summary>
-    ''' Poztring is "from-to;rowoffset", e.g. "5-12;2" reads columns 5 to 12 of the row two below
+    ''' pozicio is "from-to;rowoffset", e.g. "5-12;2" reads columns 5 to 12 of the row two below
     ''' aktsor, and a single number reads one column. Failures come back as a message, not an
     ''' exception.
     ''' </summary>
-    Private Function kiolvas(ByVal aktoldal As Integer, ByVal aktsor As Integer, ByVal Poztring As String, ByRef ertek As String) As String
+    Private Function kiolvas(ByVal aktoldal As Integer, ByVal aktsor As Integer, ByVal pozicio As String, ByRef ertek As String) As String
         Try
             ertek = ""
-            Dim apoz() As String = Split(Poztring, ";")
-            Dim ky1tol As Integer = 0
-            Dim ky1ig As Integer = 0
+            Dim apoz() As String = Split(pozicio, ";")
+            Dim oszloptol As Integer = 0
+            Dim oszlopig As Integer = 0
             Dim ysor As Integer = 0
             Try
                 'VÁLTOZÓ POZÍCIÓ FELDOLGOZÁSA
@@ -41,19 +41,19 @@ Public Class CFixTXT
                 End If
                 aktsor = aktsor + ysor
                 Dim akoz() As String = Split(apoz(0), "-")
-                ky1tol = CInt(akoz(0))
+                oszloptol = CInt(akoz(0))
                 If akoz.Count < 2 Then
-                    ky1ig = ky1tol
+                    oszlopig = oszloptol
                 Else
-                    ky1ig = CInt(akoz(1))
+                    oszlopig = CInt(akoz(1))
                 End If
             Catch ex As Exception
                 Throw New Exception("Hibás pozíció érték: " & ex.Message)
             End Try
-            Dim kyret As String = ""
-            kyret = txtolvas(_szamlatxt(aktoldal), aktsor, ky1tol, ky1ig, ertek)
-            If kyret <> "OK" Then
-                Throw New Exception(kyret)
+            Dim txtret As String = ""
+            txtret = txtolvas(_szamlatxt(aktoldal), aktsor, oszloptol, oszlopig, ertek)
+            If txtret <> "OK" Then
+                Throw New Exception(txtret)
             End If
             kiolvas = "OK"
         Catch ex As Exception
@@ -183,9 +183,9 @@ Public Class CFixTXT
                                 End Try
                             Else
                                 Dim akttabla As Integer = 1
-                                Dim aktmezo As String = ""
+                                Dim aktcsopertek As String = ""
                                 Dim formula As Boolean = False
-                                Dim formulaertek As String = ""
+                                Dim aktcsopmezo As String = ""
                                 Dim formulaerteelem As Boolean = False
                                 ' The same row range is applied to every page, with the step from
                                 ' TART or the one inherited from the parent.
@@ -207,8 +207,8 @@ Public Class CFixTXT
                                                 If formula_node.SelectSingleNode("type") Is Nothing Then
                                                     Throw New Exception("Hibás formula: " & formulanev & ", hiányzó type mező")
                                                 End If
-                                                Dim aktfomra As String = formula_node.SelectSingleNode("type").InnerText
-                                                Select Case aktfomra.ToUpper
+                                                Dim formulatipus As String = formula_node.SelectSingleNode("type").InnerText
+                                                Select Case formulatipus.ToUpper
                                                     Case "DC"
                                                         'DC EDDIG TELJESEN OK
                                                         'az adott oszlopban vannak adatok az esetek feléb - mivel ugye minden adathoz van negy mező
@@ -283,7 +283,7 @@ Public Class CFixTXT
                                                         'BOOL - Csak akkor illeszt be új sort, haha egy adott oszlopban csak egy érték van
 
                                                     Case Else
-                                                        Throw New Exception("Hibás formula típus: " & aktfomra & " Formula: " & formulanev)
+                                                        Throw New Exception("Hibás formula típus: " & formulatipus & " Formula: " & formulanev)
                                                 End Select
                                             Else
                                                 Throw New Exception("Nincs ilyen nevű formula: " & formulanev)
@@ -292,9 +292,9 @@ Public Class CFixTXT
                                         If Not formulasorok Is Nothing Then
                                             'Azokat a szülő elemeket kell végigkövetni, amelyek szöveges ismétlődést tartalmaznak
                                             Dim felvan As Boolean = False
-                                            For Each aeng As String In formulasorok
-                                                Dim aengs() As String = Split(aeng, ";")
-                                                If aengs(0) = i And aengs(1) = aktsor Then
+                                            For Each formulasor As String In formulasorok
+                                                Dim formulasorresz() As String = Split(formulasor, ";")
+                                                If formulasorresz(0) = i And formulasorresz(1) = aktsor Then
                                                     felvan = True
                                                     Exit For
                                                 End If
@@ -351,12 +351,12 @@ Public Class CFixTXT
                                         Next
                                         ' A non-empty CSOP="I" field makes the row a group row,
                                         ' and no clone is appended for it. Its value later
-                                        ' replaces the field named by formulaertek in the
+                                        ' replaces the field named by aktcsopmezo in the
                                         ' following records.
                                         If formula = True Then
                                             'formula csoportot kell azonosítani amely adott oszlop szerinti ismétlődés: Pl: DC sortípus
-                                            aktmezo = formulasormezo
-                                            formulaertek = csopmezo
+                                            aktcsopertek = formulasormezo
+                                            aktcsopmezo = csopmezo
                                         Else
                                             'A következő részlet nem túl elegáns, de gyorsan megoldja azt a problémát, hogy ne szúródjanak be
                                             'üres szoveges sorok a nyers sorozatba
@@ -371,9 +371,9 @@ Public Class CFixTXT
                                             ' An empty value neither appends nor updates a clone,
                                             ' so blank rows add no record.
                                             If Ertek <> "" Then
-                                                If child.ParentNode.Name = formulaertek Then
+                                                If child.ParentNode.Name = aktcsopmezo Then
                                                     'X ITT CSOP MÓDOSÍTÓ IS LEHET - EZ EGY CSOP ISMÉTLŐDÉS VOLT...
-                                                    celelem.SelectSingleNode(child.ParentNode.Name).InnerText = aktmezo
+                                                    celelem.SelectSingleNode(child.ParentNode.Name).InnerText = aktcsopertek
                                                 Else
                                                     celelem.SelectSingleNode(child.ParentNode.Name).InnerText = Ertek
                                                 End If
