@@ -3,10 +3,10 @@
 ''' nothing is thrown out of this class.
 ''' </summary>
 Public Class CFtp
-    Property fpthost As String = ""               'a feltöltő ftp host neve
+    Property ftphost As String = ""               'a feltöltő ftp host neve
     Property ftpuser As String = ""               'felhasználó név
-    Property fptpassw As String = ""              'felhasználó jelszó
-    Dim _ftp As Chilkat.Ftp2                      'az fpt kapcsolat.
+    Property ftppassw As String = ""              'felhasználó jelszó
+    Dim _ftp As Chilkat.Ftp2                      'az ftp kapcsolat.
 
     ''' <summary>
     ''' The unlock result is reported through hibamsg, because a constructor cannot return a value.

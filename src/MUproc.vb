@@ -89,7 +89,7 @@ Module MUproc
     Public Function XMLCharReplace(ByVal Mode As String, ByVal XMLData As String) As String
         'the array containing character pairs. Whanting to add more, edit this array!
         Dim replList() As String = {"&=&amp;", "<=&lt;", ">=&gt;", Chr(34) & "=&quot;", "'=&apos;"}
-        Dim errorInDoocument As Boolean = False
+        Dim errorInDocument As Boolean = False
         Dim prevErrLine As Long
         Dim prevErrChar As Long
         Dim ReadXml As New XmlDocument, xs As System.Xml.XmlException
@@ -118,9 +118,9 @@ Module MUproc
                 Try
 
                     ReadXml.LoadXml(XMLData)
-                    errorInDoocument = False
+                    errorInDocument = False
                 Catch xmlEx As XmlException
-                    errorInDoocument = True
+                    errorInDocument = True
 
                     'Set XmlException properties So you can use them in your code.
                     xs = xmlEx
@@ -129,7 +129,7 @@ Module MUproc
                     If prevErrLine = xs.LineNumber And prevErrChar = xs.LinePosition Then
                         ' A repeated position means the last pass repaired nothing, so stop rather
                         ' than loop forever.
-                        errorInDoocument = False
+                        errorInDocument = False
                         Exit Do
                     Else
                         'If not, assign new line and character position number to previous line variables.
@@ -201,9 +201,9 @@ Module MUproc
             Catch ex As Exception
                 ' Other failures, such as an error at position 1 making the index negative, end
                 ' the loop and return the text as repaired so far.
-                errorInDoocument = False
+                errorInDocument = False
             End Try
-        Loop Until errorInDoocument = False
+        Loop Until errorInDocument = False
 
         Return XMLData
     End Function
