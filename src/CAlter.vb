@@ -120,14 +120,14 @@ Public Class CAlter
                      If csatnode Is Nothing Then Throw New Exception(csatid & "azonosítójú csatolmány nem létezik a leíró XML-ben. Hiba a " & i.ToString & ". számlánál")
                      'próbálja meg csak egyszer rákötni---
                      If Not csatfileok.Contains(csatid) Then
-                        If csatnode.SelectSingleNode("tipus") Is Nothing Then Throw New Exception("Hiányzó tipus mező" & csatid.ToString & "csatolmánynál")
+                        If csatnode.SelectSingleNode("tipus") Is Nothing Then Throw New Exception("Hiányzó tipus mező" & csatid & "csatolmánynál")
                         ' An empty tipus defaults to 3, the "other" kind in the csat numbering.
                         If csatnode.SelectSingleNode("tipus").InnerText = "" Then csatnode.SelectSingleNode("tipus").InnerText = "3" 'Egyéb
-                        If csatnode.SelectSingleNode("filename") Is Nothing Then Throw New Exception("Hiányzó filename mező " & csatid.ToString & "csatolmánynál")
-                        If csatnode.SelectSingleNode("data") Is Nothing Then Throw New Exception("Hiányzó data mező " & csatid.ToString & "csatolmánynál")
+                        If csatnode.SelectSingleNode("filename") Is Nothing Then Throw New Exception("Hiányzó filename mező " & csatid & "csatolmánynál")
+                        If csatnode.SelectSingleNode("data") Is Nothing Then Throw New Exception("Hiányzó data mező " & csatid & "csatolmánynál")
                         If csatnode.SelectSingleNode("data").InnerText = "" Then
                            Dim s As String = csatnode.SelectSingleNode("filename").InnerText
-                           If Not IO.File.Exists(s) Then Throw New Exception(s & " állomány nem található! " & csatid.ToString & "csatolmánynál")
+                           If Not IO.File.Exists(s) Then Throw New Exception(s & " állomány nem található! " & csatid & "csatolmánynál")
                            Dim filetartalom As String = ""
                            Dim b64res As String = ""
                            b64res = MUproc.FileToBase64(s, filetartalom)
@@ -215,7 +215,7 @@ Public Class CAlter
                ' hovapath is joined without a separator, so it must end with one. At 14:05:09.37
                ' "inv.pdf" becomes "inv140509-37.pdf"; File.Move throws if that name already
                ' exists.
-               IO.File.Move(forras, hovapath & IO.Path.GetFileNameWithoutExtension(IO.Path.GetFileName(forras)) & Now.ToString("HHmmss-FF") & IO.Path.GetExtension(forras))
+               IO.File.Move(forras, hovapath & IO.Path.GetFileNameWithoutExtension(forras) & Now.ToString("HHmmss-FF") & IO.Path.GetExtension(forras))
             End If
          Next
          Return "OK"

@@ -455,7 +455,7 @@ Public Class CFixTXT
             Dim adatotxt As String() = Split(File.ReadAllText(txtpath, enc), vbCrLf)
             ' This count is only the starting size, e.g. 51 lines with 25 per page gives 2. The
             ' array grows below if more pages are read.
-            Dim ilapszam As Integer = (CInt(adatotxt.Length) - 1) / _pageline
+            Dim ilapszam As Integer = (adatotxt.Length - 1) / _pageline
             ReDim _szamlatxt(0 To ilapszam - 1)
             Using sr As StreamReader = New StreamReader(txtpath, enc)
                 Dim asor As String

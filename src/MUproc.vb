@@ -5,7 +5,6 @@ Imports System.IO
 Imports Microsoft.VisualBasic.FileIO
 Imports System.Security.Cryptography
 Module MUproc
-    Private Property success As Object
     ''' <summary>
     ''' Returns "OK" on success, otherwise an error message. base64string is assigned only on
     ''' success, so callers must check the return value before using it.
@@ -69,7 +68,6 @@ Module MUproc
                 Return zip.LastErrorText
             End If
             zip.FileName = outdir & "\" & zipnev & ".zip"
-            outdir = zip.FileName
 
             ' write it to disk.
             ret = zip.WriteZipAndClose()

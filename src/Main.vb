@@ -200,14 +200,6 @@ befut:
                     ftp_mode = Trim(szamlaitem.ToUpper)
                 End If
 
-                If szamlaitem.ToUpper.Contains("FTP:") Then
-                    Try
-                        vanftp = (Convert.ToInt32(Split(szamlaitem, ":").Last) = 1)
-                    Catch ex As Exception
-                        vanftp = False
-                    End Try
-                End If
-
                 If szamlaitem.ToUpper.StartsWith("OUT:") Then
                     Try
                         funkci &= ";" & szamlaitem
@@ -304,10 +296,10 @@ befut:
                                 Select Case mode.ToUpper
                                     Case "TXT"
                                         filelista(i, 1) = ciklus
-                                        filelista(i, 0) = System.AppDomain.CurrentDomain.BaseDirectory & "SZAMLATEMP\" & System.IO.Path.GetFileNameWithoutExtension(ciklus) & "_utf8.txt"
+                                        filelista(i, 0) = tempdir & System.IO.Path.GetFileNameWithoutExtension(ciklus) & "_utf8.txt"
                                     Case "XML"
                                         filelista(i, 1) = ciklus
-                                        filelista(i, 0) = System.AppDomain.CurrentDomain.BaseDirectory & "SZAMLATEMP\" & System.IO.Path.GetFileNameWithoutExtension(ciklus) & "_utf8.xml"
+                                        filelista(i, 0) = tempdir & System.IO.Path.GetFileNameWithoutExtension(ciklus) & "_utf8.xml"
 
                                     Case "PDF"
                                         filelista(i, 1) = ciklus
@@ -325,10 +317,10 @@ befut:
                         Select Case mode.ToUpper
                             Case "TXT"
                                 filelista(0, 1) = file
-                                filelista(0, 0) = System.AppDomain.CurrentDomain.BaseDirectory & "SZAMLATEMP\" & System.IO.Path.GetFileNameWithoutExtension(file) & "_utf8.txt"
+                                filelista(0, 0) = tempdir & System.IO.Path.GetFileNameWithoutExtension(file) & "_utf8.txt"
                             Case "XML"
                                 filelista(0, 1) = file
-                                filelista(0, 0) = System.AppDomain.CurrentDomain.BaseDirectory & "SZAMLATEMP\" & System.IO.Path.GetFileNameWithoutExtension(file) & "_utf8.xml"
+                                filelista(0, 0) = tempdir & System.IO.Path.GetFileNameWithoutExtension(file) & "_utf8.xml"
 
                             Case "PDF"
                                 filelista(0, 1) = file
@@ -340,7 +332,6 @@ befut:
 
                         Dim f As String = ""
                         Dim dt As String = Now.ToString("yy-MM-dd")
-                        Dim feltoltes As String = "XMLPOSTUP\" & args(3) & "\" & dt
                         Dim mentes As String = "XMLPOSTUP"
                         Dim mapplist() As String = {args(3), dt}
 
@@ -393,7 +384,6 @@ befut:
                         GoTo kimegy
 
                     End If
-                    Dim cikl As Integer = 0
                     Dim kezdo As Integer = 0 - maxfiledarabin
                     Do While kezdo + maxfiledarabin <= filelista.GetUpperBound(0)
                         kezdo += maxfiledarabin
@@ -583,7 +573,6 @@ kihagy2:
 
 
                                             Next
-                                            ox = Nothing
                                             ox = New XmlDocument
                                             ox.LoadXml(xmlsz.OuterXml)
                                         Else
@@ -591,7 +580,6 @@ kihagy2:
                                                 hiba.Add(xmlel.FileList(pelda, 1) & " file-ban nem szerepelhet több szamlak mező!")
                                                 GoTo kihagy
                                             End If
-                                            ox = Nothing
                                             ox = New XmlDocument
                                             Dim xk As String = ""
                                             For v As Integer = 0 To szamlak.Count - 1
@@ -632,9 +620,8 @@ kihagy:
                         If Not xmlel.descszamlaparser() Then hiba.AddRange(xmlel.hibalist) : GoTo kovetkezo
                         If System.IO.File.Exists(tempdir & "\outxml.zip") Then System.IO.File.Delete(tempdir & "\outxml.zip")
                         Dim output As String = ""
-                        Dim kodolas As String = "utf-8"
 
-                        output = BeZip(xmlel.CommXML.OuterXml, tempdir, "outxml", kodolas, 0)
+                        output = BeZip(xmlel.CommXML.OuterXml, tempdir, "outxml", "utf-8", 0)
                         If output <> "OK" Then
                             hiba.Add("Hiba a kommunikációs XML betömörítése közben: " & output)
                             GoTo kovetkezo
@@ -672,7 +659,6 @@ kihagy:
                                 log.Add(Now.ToString("HH:mm:ss") & " - SERVICE : HTTP hívás.....")
                             End If
 
-                            output = ""
                             Dim strencname As String = ""
 
                             output = MUproc.FileToBase64(tempdir & "\outxml.zip", strencname)
@@ -773,8 +759,7 @@ kovetkezo:
                     Dim fixtxt As CFixTXT
                     Dim outdoc As New XmlDocument
                     outdoc.LoadXml("<szamlak NO=""""></szamlak>")
-                    Dim sh As String = "utf-8"
-                    Dim decl As XmlDeclaration = outdoc.CreateXmlDeclaration("1.0", sh, Nothing)
+                    Dim decl As XmlDeclaration = outdoc.CreateXmlDeclaration("1.0", "utf-8", Nothing)
 
                     Dim rootElement As XmlElement = outdoc.DocumentElement
                     outdoc.InsertBefore(decl, rootElement)
@@ -895,7 +880,7 @@ kovetkezo:
                             Else
                                 Throw New Exception("Az XML-ben hibásan, vagy nincsenek megjelölve csatolandó állományok!")
                             End If
-                            Dim xmlfilename As String = Path.GetFileName(Path.GetFileNameWithoutExtension(file))
+                            Dim xmlfilename As String = Path.GetFileNameWithoutExtension(file)
                             output = BeZip(xmlcontent.OuterXml, tempdir, xmlfilename, encname, 0)
 
                             If output = "OK" Then
@@ -940,7 +925,7 @@ kovetkezo:
                     For Each fn As String In xmltarolo
                         Try
                             If tulnagy Or kiegyeztetes Then xmlcontent.Load(fn)
-                            Dim filenev As String = System.IO.Path.GetFileNameWithoutExtension(System.IO.Path.GetFileName(fn)) & Now.ToString("HHmmss-FF")
+                            Dim filenev As String = System.IO.Path.GetFileNameWithoutExtension(fn) & Now.ToString("HHmmss-FF")
                             Dim output As String = BeZip(xmlcontent.OuterXml, tempdir, filenev, encname, 0)
                             If Not output = "OK" Then Throw New Exception(output)
                             Try
@@ -1077,7 +1062,7 @@ kimegy:
                 swh.Close()
             Else
                 Try
-                    System.IO.File.Delete(System.AppDomain.CurrentDomain.BaseDirectory & "SZAMLATEMP\hiba.txt")
+                    System.IO.File.Delete(hibaneve)
                 Catch ex As Exception
                     hiba.Add(ex.Message)
                     vanhiba = True
@@ -1091,7 +1076,7 @@ kimegy:
                 Dim psi As System.Diagnostics.ProcessStartInfo = New System.Diagnostics.ProcessStartInfo("XMLPostLogshow.exe")
                 psi.WindowStyle = System.Diagnostics.ProcessWindowStyle.Normal
                 psi.UseShellExecute = False
-                psi.Arguments = vanhiba.ToString & " " & partnerrs.ToString & " """ & filename.ToString & """ """ & hibaneve.ToString & """ """ & logshow.Replace("""", "") & """"
+                psi.Arguments = vanhiba.ToString & " " & partnerrs.ToString & " """ & filename & """ """ & hibaneve & """ """ & logshow.Replace("""", "") & """"
 
                 System.Diagnostics.Process.Start(psi)
 
@@ -1148,7 +1133,6 @@ kimegy:
                         Try
                             cc = zipcontent.Substring(zipcontent.IndexOf("encoding=", StringComparison.OrdinalIgnoreCase), zipcontent.IndexOf(">") - zipcontent.IndexOf("encoding=", StringComparison.OrdinalIgnoreCase))
                             cc = cc.Substring(cc.IndexOf("""") + 1, cc.LastIndexOf("""") - (cc.IndexOf("""") + 1))
-                            kodolas = Nothing
                             Try
                                 kodolas = Encoding.GetEncoding(cc)
                             Catch ex As Exception
@@ -1173,7 +1157,6 @@ kimegy:
                         Try
                             cc = zipcontent.Substring(zipcontent.IndexOf("encoding=", StringComparison.OrdinalIgnoreCase), zipcontent.IndexOf(">") - zipcontent.IndexOf("encoding=", StringComparison.OrdinalIgnoreCase))
                             cc = cc.Substring(cc.IndexOf("""") + 1, cc.LastIndexOf("""") - (cc.IndexOf("""") + 1))
-                            kodolas = Nothing
                             Try
                                 kodolas = Encoding.GetEncoding(cc)
                             Catch ex As Exception
@@ -1204,9 +1187,8 @@ kimegy:
 
 
             Dim sorozat As Integer = 1
-            Dim szamladb As Integer = 0
             Dim xmlnodes As XmlNodeList = origxml.SelectNodes("szamlak/szamla")
-            szamladb = xmlnodes.Count
+            Dim szamladb As Integer = xmlnodes.Count
 
             If szamladb = 1 And filesize > maxfilesizein Then Throw New Exception("Az XML nem darabolható, és mérete túl nagy")
 
@@ -1223,7 +1205,7 @@ kimegy:
 
                     If Not szamlasor.SelectSingleNode("csatoltfile") Is Nothing Then
                         If Not Trim(szamlasor.SelectSingleNode("csatoltfile").InnerText) = "" Then
-                            For Each strsz As String In Trim(szamlasor.SelectSingleNode("csatoltfile").InnerText).Split(New Char() {Chr(59)}, StringSplitOptions.RemoveEmptyEntries)
+                            For Each strsz As String In Trim(szamlasor.SelectSingleNode("csatoltfile").InnerText).Split(New Char() {";"c}, StringSplitOptions.RemoveEmptyEntries)
                                 Dim csatoltxml As XmlNode = origxml.SelectSingleNode("szamlak/csatoltfileok/file [@ID='" & strsz & "']")
                                 If Not csatoltxml Is Nothing Then
                                     Dim xmlimp As XmlNode = outdoc.ImportNode(csatoltxml, True)
@@ -1239,7 +1221,7 @@ kimegy:
 
                     If Not szamlasor.SelectSingleNode("csatoltfile") Is Nothing Then
                         If Not Trim(szamlasor.SelectSingleNode("csatoltfile").InnerText) = "" Then
-                            For Each strsz As String In Trim(szamlasor.SelectSingleNode("csatoltfile").InnerText).Split(New Char() {Chr(59)}, StringSplitOptions.RemoveEmptyEntries)
+                            For Each strsz As String In Trim(szamlasor.SelectSingleNode("csatoltfile").InnerText).Split(New Char() {";"c}, StringSplitOptions.RemoveEmptyEntries)
                                 Dim csatoltxml As XmlNode = origxml.SelectSingleNode("szamlak/csatoltfileok/file [@ID='" & strsz & "']")
                                 If Not csatoltxml Is Nothing Then
                                     Dim xmlimp As XmlNode = outdoc2.ImportNode(csatoltxml, True)
