@@ -399,15 +399,15 @@ befut:
                         Next
                         If mode.ToUpper = "TXT" Or mode.ToUpper = "XML" Then
 
-                            For pelda As Integer = 0 To xmlel.FileList.GetUpperBound(0)
-                                Dim utf8file As String = xmlel.FileList(pelda, 0)
+                            For fileindex As Integer = 0 To xmlel.FileList.GetUpperBound(0)
+                                Dim utf8file As String = xmlel.FileList(fileindex, 0)
                                 Dim olvasas As Encoding
                                 If encname = "" Then
                                     olvasas = Encoding.Default
                                 Else
                                     olvasas = Encoding.GetEncoding(encname)
                                 End If
-                                Dim txtRead As New StreamReader(xmlel.FileList(pelda, 1), olvasas)
+                                Dim txtRead As New StreamReader(xmlel.FileList(fileindex, 1), olvasas)
                                 Try
 
                                     Dim str As String = txtRead.ReadToEnd
@@ -422,7 +422,7 @@ befut:
                                         Dim szamlak As XmlNodeList = ox.GetElementsByTagName("szamlak")
                                         Dim szamla As XmlNodeList = ox.GetElementsByTagName("szamla")
                                         If szamla.Count = 0 Then
-                                            hiba.Add(xmlel.FileList(pelda, 1) & " file-ban nincs szamla mező!")
+                                            hiba.Add(xmlel.FileList(fileindex, 1) & " file-ban nincs szamla mező!")
                                             GoTo kihagy
                                         End If
                                         If szamlak.Count = 0 Then
@@ -577,7 +577,7 @@ kihagy2:
                                             ox.LoadXml(xmlsz.OuterXml)
                                         Else
                                             If szamlak.Count > 1 Then
-                                                hiba.Add(xmlel.FileList(pelda, 1) & " file-ban nem szerepelhet több szamlak mező!")
+                                                hiba.Add(xmlel.FileList(fileindex, 1) & " file-ban nem szerepelhet több szamlak mező!")
                                                 GoTo kihagy
                                             End If
                                             ox = New XmlDocument
@@ -600,14 +600,14 @@ kihagy2:
                                         sw.Close()
                                     End Using
                                 Catch ex As Exception
-                                    hiba.Add(xmlel.FileList(pelda, 1) & " file-ban: " & ex.Message)
+                                    hiba.Add(xmlel.FileList(fileindex, 1) & " file-ban: " & ex.Message)
                                     GoTo kihagy
                                 Finally
                                     If txtRead IsNot Nothing Then
                                         txtRead.Dispose()
                                     End If
                                 End Try
-                                log.Add(Now.ToString("HH:mm:ss") & " - " & Path.GetFileName(xmlel.FileList(pelda, 1)) & "beolvasása kész")
+                                log.Add(Now.ToString("HH:mm:ss") & " - " & Path.GetFileName(xmlel.FileList(fileindex, 1)) & "beolvasása kész")
 kihagy:
                             Next
                         End If
@@ -659,9 +659,9 @@ kihagy:
                                 log.Add(Now.ToString("HH:mm:ss") & " - SERVICE : HTTP hívás.....")
                             End If
 
-                            Dim strencname As String = ""
+                            Dim zipbase64 As String = ""
 
-                            output = MUproc.FileToBase64(tempdir & "\outxml.zip", strencname)
+                            output = MUproc.FileToBase64(tempdir & "\outxml.zip", zipbase64)
 
                             If IO.File.Exists(tempdir & "\outxml.zip") Then IO.File.Delete(tempdir & "\outxml.zip")
                             If output <> "OK" Then
@@ -676,7 +676,7 @@ kihagy:
                             If dbinsert Then sendcmd &= ";DATABASE"
                             If Not ftp_mode = "" Then sendcmd &= ";" & ftp_mode
                             If Not adminemail = "" Then sendcmd &= ";EMAIL:" & adminemail
-                            Dim valasz As String = webmakexml.A00_FILE(strencname, sendcmd, args(3), -1, True, args(4))
+                            Dim valasz As String = webmakexml.A00_FILE(zipbase64, sendcmd, args(3), -1, True, args(4))
 
                             If valasz <> "" Then
                                 Try
